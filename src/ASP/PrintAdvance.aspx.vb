@@ -5,6 +5,7 @@ Imports System.Web.UI.HtmlControls
 Namespace ASP
 Public Class ip_printadvance_aspx
     Inherits Global.IP_PrintAdvance
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared __initialized As Boolean
 
