@@ -16,6 +16,7 @@ error_log $RUN/error.log;
 events {}
 http {
   access_log off;
+  charset utf-8;
   client_body_temp_path $RUN;
   fastcgi_temp_path $RUN;
   server {
