@@ -10,18 +10,18 @@ Public Class PrintPageTests
     <Fact>
     Public Sub AdvanceReceiptPrintsEachPaymentLineWithTheTotalInWords()
         RunSql(Site.Database, "INSERT INTO advance_receipt VALUES ('A1', 'AR-001', '2026-12-01', 'P100', 'anil kumar', '45 Y', 'House 7'," &
-            " 'MG Road', '', 'Kochi', 'IP200', '2026-11-30', 'dr. meera', 'Cardiology', 'B-12', 'Ward A', 'First advance', 15250.5, 'cashier1');" &
-            "INSERT INTO advance_payment VALUES ('A1', 'Cash', '', '', '', 5250.5);" &
+            " 'MG Road', '', 'Kochi', 'IP200', '2026-11-30', 'dr. meera', 'Cardiology', 'B-12', 'Ward A', 'First advance', 1234567.89, 'cashier1');" &
+            "INSERT INTO advance_payment VALUES ('A1', 'Cash', '', '', '', 1224567.89);" &
             "INSERT INTO advance_payment VALUES ('A1', 'Card', '4111', '2028-01', 'VISA', 10000);")
         Dim area As String = Site.PrintArea("?ReqType=IP_PrintBill&arslno=A1")
         Assert.Contains("<td colspan=""3"">  House 7,MG Road,Kochi</td>", area)
         Assert.Contains("<td>Anil Kumar</td>", area)
         Assert.Contains("<h2 style=""text-align:center;margin:0;"">City Hospital</h2>", area)
         Assert.Contains("12 Main Road, Kochi, Kerala", area)
-        Assert.Matches("<td[^>]*>1</td>\s*<td[^>]*>Cash</td>(\s*<td[^>]*></td>){3}\s*<td[^>]*>5,250.500</td>", area)
+        Assert.Matches("<td[^>]*>1</td>\s*<td[^>]*>Cash</td>(\s*<td[^>]*></td>){3}\s*<td[^>]*>1,224,567.890</td>", area)
         Assert.Matches("<td[^>]*>2</td>\s*<td[^>]*>Card</td>\s*<td[^>]*>4111</td>\s*<td[^>]*>2028-01</td>\s*<td[^>]*>VISA</td>\s*<td[^>]*>10,000.000</td>", area)
-        Assert.Contains("Total: 15,250.500", area)
-        Assert.Contains("Fifteen Thousand Two Hundred  and Fifty Rupees and Fifty Paise Only", area)
+        Assert.Contains("Total: 1,234,567.890", area)
+        Assert.Contains("Twelve Lakh Thirty Four Thousand Five Hundred  and Sixty Seven Rupees and Eighty Nine Paise Only", area)
         Assert.Contains("Received by: cashier1", area)
         Assert.Contains("Printed by: admin", area)
         Assert.Contains("Counter: Main Counter", area)
