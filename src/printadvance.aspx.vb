@@ -99,7 +99,7 @@ Public Class IP_PrintAdvance
                 'Table configuration
                 objlbl = _genfun.GetPrintTable(htmlString)
 
-                htmlString = htmlString.Replace("[REMARKS]", rsData.Rows(0)("IRC_DESC").ToString)
+                htmlString = htmlString.Replace("[REMARKS]", Server.HtmlEncode(rsData.Rows(0)("IRC_DESC").ToString))
 
                 objPrintTable = objlbl.GetPrintTable("[item List]")
                 strbld.AppendLine("<table id='tblproList'  cellspacing='0' cellpadding='2' style='" & objPrintTable.TableStyle & "'>")
@@ -184,6 +184,8 @@ Public Class IP_PrintAdvance
                         Dim Errorfilename As String = Server.MapPath("../Errorlog/") & "DiscountVoucher_" & DateTime.Now.ToString("dd-MM-yyyy hh-mm-ss") & ".html"
                         If System.IO.File.Exists(Errorfilename) = False Then
                             fs = System.IO.File.Create(Errorfilename)
+                        Else
+                            fs = System.IO.File.Open(Errorfilename, FileMode.Append)
                         End If
                         Dim srr As StreamWriter = New StreamWriter(fs)
                         srr.Write(htmlString)
@@ -332,12 +334,12 @@ Public Class IP_PrintAdvance
 
                 strbld.AppendLine("        </tbody></table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
-                htmlString = htmlString.Replace("[Remarks]", objDt.Rows(0)("ARC_DESCRIPTION").ToString())
+                htmlString = htmlString.Replace("[Remarks]", Server.HtmlEncode(objDt.Rows(0)("ARC_DESCRIPTION").ToString()))
                 htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Rows(0)("ARN_AMOUNT").ToString) <> 0, objDt.Rows(0)("ARN_AMOUNT").ToString, 0), Convert.ToInt32(decimalCount)))
 
                 htmlString = htmlString.Replace("[PrintDate]", DateTime.Today())
                 htmlString = htmlString.Replace("[UserName]", Session("UserName").ToString())
-                htmlString = htmlString.Replace("[counter]", StrConv(Session("CounterName").ToString(), VbStrConv.ProperCase))
+                htmlString = htmlString.Replace("[counter]", StrConv(Convert.ToString(Session("CounterName")), VbStrConv.ProperCase))
                 htmlString = htmlString.Replace("[user]", objDt.Rows(0)("USC_ALIAS").ToString)
                 Dim amt = NumberToWords(IIf(Convert.ToDouble(objDt.Rows(0)("ARN_AMOUNT").ToString) <> 0, objDt.Rows(0)("ARN_AMOUNT").ToString, 0))
                 htmlString = htmlString.Replace("[rupees]", amt.ToString)
@@ -393,20 +395,20 @@ Public Class IP_PrintAdvance
                     i += 1
                     strbld.AppendLine("<tr>")
                     strbld.AppendLine("<td style='width:2px;text-align:left;padding-top: .5em; padding-bottom: .5em;'>" & i & "</td>")
-                    strbld.AppendLine("<td style='width:5px;text-align:left;padding-top: .5em; padding-bottom: .5em;'>" & dr("pcc_desc") & "</td>")
+                    strbld.AppendLine("<td style='width:5px;text-align:left;padding-top: .5em; padding-bottom: .5em;'>" & Server.HtmlEncode(dr("pcc_desc").ToString) & "</td>")
                     strbld.AppendLine("<td style='width:3px;text-align:right;padding-top: .5em; padding-bottom: .5em;'>" & FormatNumber(IIf(Convert.ToDouble(dr("totamt")) <> 0, Convert.ToDouble(dr("totamt").ToString), 0), Convert.ToInt32(decimalCount)) & "</td>")
                     strbld.AppendLine("</tr>")
                 Next
 
                 strbld.AppendLine("        </tbody></table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
-                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Rows(0)("totamt").ToString) <> 0, objDt.Rows(0)("totamt").ToString, 0), Convert.ToInt32(decimalCount)))
+                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Compute("SUM(totamt)", "").ToString) <> 0, objDt.Compute("SUM(totamt)", "").ToString, 0), Convert.ToInt32(decimalCount)))
 
                 htmlString = htmlString.Replace("[PrintDate]", DateTime.Today())
                 htmlString = htmlString.Replace("[user]", Session("UserName").ToString())
-                htmlString = htmlString.Replace("[counter]", Session("CounterName").ToString())
+                htmlString = htmlString.Replace("[counter]", Convert.ToString(Session("CounterName")))
                 Dim amt As String
-                amt = NumberToWords(IIf(Convert.ToDouble(objDt.Rows(0)("totamt").ToString) <> 0, objDt.Rows(0)("totamt").ToString, 0))
+                amt = NumberToWords(IIf(Convert.ToDouble(objDt.Compute("SUM(totamt)", "").ToString) <> 0, objDt.Compute("SUM(totamt)", "").ToString, 0))
                 htmlString = htmlString.Replace("[rupees]", amt.ToString)
                 PrintAreaDiv.InnerHtml = htmlString
             End If

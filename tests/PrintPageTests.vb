@@ -10,7 +10,7 @@ Public Class PrintPageTests
     <Fact>
     Public Sub AdvanceReceiptPrintsEachPaymentLineWithTheTotalInWords()
         RunSql(Site.Database, "INSERT INTO advance_receipt VALUES ('A1', 'AR-001', '2026-12-01', 'P100', 'anil kumar', '45 Y', 'House 7'," &
-            " 'MG Road', '', 'Kochi', 'IP200', '2026-11-30', 'dr. meera', 'Cardiology', 'B-12', 'Ward A', 'First advance', 1234567.89, 'cashier1');" &
+            " 'MG Road', '', 'Kochi', 'IP200', '2026-11-30', 'dr. meera', 'Cardiology', 'B-12', 'Ward A', 'Advance for <surgery>', 1234567.89, 'cashier1');" &
             "INSERT INTO advance_payment VALUES ('A1', 'Cash', '', '', '', 1224567.89);" &
             "INSERT INTO advance_payment VALUES ('A1', 'Card', '4111', '2028-01', 'VISA', 10000);")
         Dim area As String = Site.PrintArea("?ReqType=IP_PrintBill&arslno=A1")
@@ -22,15 +22,17 @@ Public Class PrintPageTests
         Assert.Matches("<td[^>]*>2</td>\s*<td[^>]*>Card</td>\s*<td[^>]*>4111</td>\s*<td[^>]*>2028-01</td>\s*<td[^>]*>VISA</td>\s*<td[^>]*>10,000.000</td>", area)
         Assert.Contains("Total: 1,234,567.890", area)
         Assert.Contains("Twelve Lakh Thirty Four Thousand Five Hundred  and Sixty Seven Rupees and Eighty Nine Paise Only", area)
+        Assert.Contains("Remarks: Advance for &lt;surgery&gt;</p>", area)
         Assert.Contains("Received by: cashier1", area)
         Assert.Contains("Printed by: admin", area)
         Assert.Contains("Counter: Main Counter", area)
     End Sub
 
     <Fact>
-    Public Sub PettyCashVoucherPrintsItsLineAndMarksACancelledOne()
+    Public Sub PettyCashVoucherPrintsItsLinesWithTheirSumAndMarksACancelledOne()
         RunSql(Site.Database, "INSERT INTO petty_cash VALUES ('C1', 'PC-001', '2026-12-02', 'Cash', 'C', 'Stationery', 340);" &
-            "INSERT INTO petty_cash VALUES ('C2', 'PC-002', '2026-12-03', 'Cash', '', 'Tea', 75.25);")
+            "INSERT INTO petty_cash VALUES ('C2', 'PC-002', '2026-12-03', 'Cash', '', 'Tea', 75.25);" &
+            "INSERT INTO petty_cash VALUES ('C2', 'PC-002', '2026-12-03', 'Cash', '', 'Pens <blue>', 24.5);")
         Dim cancelled As String = Site.PrintArea("?ReqType=IP_PettyCash&pccslno=C1")
         Assert.Contains("Petty Cash Voucher (Cancelled)", cancelled)
         Assert.Contains("12 Main Road, Kochi, Kerala", cancelled)
@@ -42,13 +44,15 @@ Public Class PrintPageTests
         Assert.Contains("Counter: main counter", cancelled)
         Dim kept As String = Site.PrintArea("?ReqType=IP_PettyCash&pccslno=C2")
         Assert.Contains("Petty Cash Voucher </h3>", kept)
-        Assert.Contains("Seventy Five Rupees and Twenty Five Paise Only", kept)
+        Assert.Matches("<td[^>]*>2</td>\s*<td[^>]*>Pens &lt;blue&gt;</td>\s*<td[^>]*>24.500</td>", kept)
+        Assert.Contains("Total: 99.750", kept)
+        Assert.Contains("Ninety Nine Rupees and Seventy Five Paise Only", kept)
     End Sub
 
     Private Sub AddDiscount(ByVal serial As String, ByVal total As String, ByVal discount As String)
         RunSql(Site.Database, "INSERT OR IGNORE INTO patient VALUES ('P100', 'Anil Kumar', '45 Y', 'House 7', 'MG Road', '9800000000', 'IP200', 'Dr. Meera', 'ABCDE1234F');" &
             "INSERT INTO bill VALUES ('" & serial & "', 9000, 1000, 500, 7500);" &
-            "INSERT INTO ip_receipt VALUES ('" & serial & "', 'P100', '2026-12-03 15:45', 'Approved', 'DM-001', '2026-12-03', " & total & ", " & discount & ", 'cashier1');")
+            "INSERT INTO ip_receipt VALUES ('" & serial & "', 'P100', '2026-12-03 15:45', 'Approved <by MD>', 'DM-001', '2026-12-03', " & total & ", " & discount & ", 'cashier1');")
     End Sub
 
     <Fact>
@@ -61,6 +65,7 @@ Public Class PrintPageTests
         Assert.Matches("(<th style='width:1[45]%;color:white;text-align:left;'>(Bill No|Bill Date|Bill Amount|Discount|Patient Payable|Credit|Balance)</th>\s*){7}</tr>", area)
         Assert.Matches(">DM-001</td>\s*<td[^>]*>03/12/2026</td>\s*<td[^>]*> 10,000.000 </td>\s*<td[^>]*>1,000.000</td>\s*" &
             "<td[^>]*>10,000.000</td>\s*<td[^>]*>500.000</td>\s*<td[^>]*>2,500.000</td>", area)
+        Assert.Contains("Remarks: Approved &lt;by MD&gt;</p>", area)
         Assert.Contains("Prepared by: cashier1", area)
         Assert.Contains("Outlet: IP Billing Counter", area)
         Assert.DoesNotContain("PrintTable", area)

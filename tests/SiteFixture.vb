@@ -10,7 +10,14 @@ Public Class SiteFixture
     Private ReadOnly Server As Process
 
     Public Sub New()
+        Me.New("")
+    End Sub
+
+    ''' <summary>A site whose web.config leaves out the named appSettings key, so the session lacks it.</summary>
+    Protected Sub New(ByVal leftOutSetting As String)
         Process.Start("cp", "-r """ & Path.Combine(Repo, "src") & "/."" """ & Site & """").WaitForExit()
+        Dim config As String = Path.Combine(Site, "web.config")
+        File.WriteAllText(config, Text.RegularExpressions.Regex.Replace(File.ReadAllText(config), "<add key=""" & leftOutSetting & """[^>]*>", ""))
         If File.Exists(Database) Then File.Delete(Database)
         If Directory.Exists(Path.Combine(Site, "Errorlog")) Then Directory.Delete(Path.Combine(Site, "Errorlog"), True)
         CreateDatabase(Database)

@@ -134,8 +134,8 @@ Public Class ip_printadvance_aspx
         ' together.
         Me.WriteUTF8ResourceString(__w, 0, 794, True)
         __w.Write(Session("CounterName"))
-        __w.Write(".toString()'.length > 0) {" & vbCrLf & "                    var CounterName = '")
-        __w.Write(Session("CounterName").ToString())
+        __w.Write("'.toString().length > 0) {" & vbCrLf & "                    var CounterName = '")
+        __w.Write(Convert.ToString(Session("CounterName")))
         Me.WriteUTF8ResourceString(__w, 794, 714, True)
     End Sub
 

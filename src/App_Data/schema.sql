@@ -11,8 +11,8 @@ CREATE TABLE advance_receipt (ARSLNO TEXT PRIMARY KEY, AR_no TEXT, ARD_DATE TEXT
     NSC_DESC TEXT, ARC_DESCRIPTION TEXT, ARN_AMOUNT DOUBLE, USC_ALIAS TEXT);
 CREATE TABLE advance_payment (ARSLNO TEXT REFERENCES advance_receipt, cashtype TEXT, ARC_CHEQUNO TEXT,
     ARC_CHEQDATE TEXT, ARC_CARDNAME TEXT, total DOUBLE);
--- PCC_CANCEL is 'C' for a cancelled voucher.
-CREATE TABLE petty_cash (PCCSLNO TEXT PRIMARY KEY, PC_NO TEXT, PCD_DATE TEXT, cashtype TEXT, PCC_CANCEL TEXT,
+-- One row per line of a petty cash voucher; PCC_CANCEL is 'C' for a cancelled voucher.
+CREATE TABLE petty_cash (PCCSLNO TEXT, PC_NO TEXT, PCD_DATE TEXT, cashtype TEXT, PCC_CANCEL TEXT,
     pcc_desc TEXT, totamt DOUBLE);
 -- The final bill and the IP receipt that grants its discount.
 CREATE TABLE bill (DMCSLNO TEXT PRIMARY KEY, DMN_finalPTPAYABLE DOUBLE, ADVCH DOUBLE, DMN_CREDIT DOUBLE, DMN_RECVD DOUBLE);
