@@ -402,13 +402,14 @@ Public Class IP_PrintAdvance
 
                 strbld.AppendLine("        </tbody></table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
-                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Compute("SUM(totamt)", "").ToString) <> 0, objDt.Compute("SUM(totamt)", "").ToString, 0), Convert.ToInt32(decimalCount)))
+                Dim totamt As Object = objDt.Compute("SUM(totamt)", "")
+                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(totamt.ToString) <> 0, totamt.ToString, 0), Convert.ToInt32(decimalCount)))
 
                 htmlString = htmlString.Replace("[PrintDate]", DateTime.Today())
                 htmlString = htmlString.Replace("[user]", Session("UserName").ToString())
                 htmlString = htmlString.Replace("[counter]", Convert.ToString(Session("CounterName")))
                 Dim amt As String
-                amt = NumberToWords(IIf(Convert.ToDouble(objDt.Compute("SUM(totamt)", "").ToString) <> 0, objDt.Compute("SUM(totamt)", "").ToString, 0))
+                amt = NumberToWords(IIf(Convert.ToDouble(totamt.ToString) <> 0, totamt.ToString, 0))
                 htmlString = htmlString.Replace("[rupees]", amt.ToString)
                 PrintAreaDiv.InnerHtml = htmlString
             End If
