@@ -14,7 +14,7 @@ Public Class IP_PrintAdvance
     Protected WithEvents PrintAreaDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
     Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
 
-    Private decimalCount As Decimal
+    Private decimalCount As Integer
     Private _genfun As New GenFunction
 
 
@@ -23,7 +23,7 @@ Public Class IP_PrintAdvance
         Dim hcbll As New HospitalBLL
         Dim hccriteria As New Criteria
         hcdto = hcbll.Retrieve(hccriteria)(0)
-        decimalCount = Convert.ToDecimal(hcdto.HospitalDecimal)
+        decimalCount = hcdto.HospitalDecimal
         If (Not IsPostBack) Then
             Dim type As String = Request("ReqType")
             If (type = "IP_PrintBill") Then
@@ -126,26 +126,26 @@ Public Class IP_PrintAdvance
                                     strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & _genfun.GetDateString(rsData.Rows(0)("Billdate"), "dd/MM/yyyy") & "</td>")
                                 Case "BillAmount"
                                     If (Not IsDBNull(rsData.Rows(0)("IRN_TOTAL"))) Then
-                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'> " & FormatNumber(rsData.Rows(0)("IRN_TOTAL"), Convert.ToInt32(decimalCount)) & " </td>")
+                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'> " & FormatNumber(rsData.Rows(0)("IRN_TOTAL"), decimalCount) & " </td>")
                                     Else
-                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'> " & FormatNumber(0, Convert.ToInt32(decimalCount)) & " </td>")
+                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'> " & FormatNumber(0, decimalCount) & " </td>")
                                     End If
                                 Case "Discount"
                                     If (Not IsDBNull(rsData.Rows(0)("IRN_DISCOUNT"))) Then
-                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(rsData.Rows(0)("IRN_DISCOUNT"), Convert.ToInt32(decimalCount)) & "</td>")
+                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(rsData.Rows(0)("IRN_DISCOUNT"), decimalCount) & "</td>")
                                     Else
-                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(0, Convert.ToInt32(decimalCount)) & "</td>")
+                                        strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(0, decimalCount) & "</td>")
                                     End If
                                 Case "PatPayable"
                                     Dim patpayable As String = (Math.Round(Convert.ToDouble(ptpayabledt.Rows(0)("DMN_finalPTPAYABLE")) + Convert.ToDouble(ptpayabledt.Rows(0)("ADVCH")), 2)).ToString("0.00")
-                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(patpayable, Convert.ToInt32(decimalCount)) & "</td>")
+                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(patpayable, decimalCount) & "</td>")
 
                                 Case "Credit"
-                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(ptpayabledt.Rows(0)("DMN_CREDIT").ToString, Convert.ToInt32(decimalCount)) & "</td>")
+                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(ptpayabledt.Rows(0)("DMN_CREDIT").ToString, decimalCount) & "</td>")
 
                                 Case "Balance"
                                     Dim balance As String = ((Math.Round(Convert.ToDecimal(ptpayabledt.Rows(0)("DMN_finalPTPAYABLE").ToString), 2)) + (Math.Round(Convert.ToDecimal(ptpayabledt.Rows(0)("ADVCH").ToString), 2)) - (Math.Round(Convert.ToDecimal(ptpayabledt.Rows(0)("DMN_RECVD").ToString), 2)))
-                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(balance, Convert.ToInt32(decimalCount)) & "</td>")
+                                    strbld.AppendLine("<td style='" & objProdetailField.ItemStyle & objPrintTable.ItemDefaultCellStyle & "'>" & FormatNumber(balance, decimalCount) & "</td>")
 
                             End Select
                         End If
@@ -326,7 +326,7 @@ Public Class IP_PrintAdvance
                     strbld.AppendLine("<td style='width:25%;text-align:left;'>" & dr("ARC_CHEQUNO") & "</td>")
                     strbld.AppendLine("<td style='width:25%;text-align:left;'>" & dr("ARC_CHEQDATE") & "</td>")
                     strbld.AppendLine("<td style='width:15%;text-align:left;'>" & dr("ARC_CARDNAME") & "</td>")
-                    strbld.AppendLine("<td style='width:15%;text-align:right;'>" & FormatNumber(IIf(Convert.ToDouble(dr("total")) <> 0, Convert.ToDouble(dr("total").ToString), 0), Convert.ToInt32(decimalCount)) & "</td>")
+                    strbld.AppendLine("<td style='width:15%;text-align:right;'>" & FormatNumber(IIf(Convert.ToDouble(dr("total")) <> 0, Convert.ToDouble(dr("total").ToString), 0), decimalCount) & "</td>")
 
                     strbld.AppendLine("</tr>")
 
@@ -335,7 +335,7 @@ Public Class IP_PrintAdvance
                 strbld.AppendLine("        </tbody></table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
                 htmlString = htmlString.Replace("[Remarks]", Server.HtmlEncode(objDt.Rows(0)("ARC_DESCRIPTION").ToString()))
-                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Rows(0)("ARN_AMOUNT").ToString) <> 0, objDt.Rows(0)("ARN_AMOUNT").ToString, 0), Convert.ToInt32(decimalCount)))
+                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(objDt.Rows(0)("ARN_AMOUNT").ToString) <> 0, objDt.Rows(0)("ARN_AMOUNT").ToString, 0), decimalCount))
 
                 htmlString = htmlString.Replace("[PrintDate]", DateTime.Today())
                 htmlString = htmlString.Replace("[UserName]", Session("UserName").ToString())
@@ -396,14 +396,14 @@ Public Class IP_PrintAdvance
                     strbld.AppendLine("<tr>")
                     strbld.AppendLine("<td style='width:2px;text-align:left;padding-top: .5em; padding-bottom: .5em;'>" & i & "</td>")
                     strbld.AppendLine("<td style='width:5px;text-align:left;padding-top: .5em; padding-bottom: .5em;'>" & Server.HtmlEncode(dr("pcc_desc").ToString) & "</td>")
-                    strbld.AppendLine("<td style='width:3px;text-align:right;padding-top: .5em; padding-bottom: .5em;'>" & FormatNumber(IIf(Convert.ToDouble(dr("totamt")) <> 0, Convert.ToDouble(dr("totamt").ToString), 0), Convert.ToInt32(decimalCount)) & "</td>")
+                    strbld.AppendLine("<td style='width:3px;text-align:right;padding-top: .5em; padding-bottom: .5em;'>" & FormatNumber(IIf(Convert.ToDouble(dr("totamt")) <> 0, Convert.ToDouble(dr("totamt").ToString), 0), decimalCount) & "</td>")
                     strbld.AppendLine("</tr>")
                 Next
 
                 strbld.AppendLine("        </tbody></table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
                 Dim totamt As Object = objDt.Compute("SUM(totamt)", "")
-                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(totamt.ToString) <> 0, totamt.ToString, 0), Convert.ToInt32(decimalCount)))
+                htmlString = htmlString.Replace("[Total]", FormatNumber(IIf(Convert.ToDouble(totamt.ToString) <> 0, totamt.ToString, 0), decimalCount))
 
                 htmlString = htmlString.Replace("[PrintDate]", DateTime.Today())
                 htmlString = htmlString.Replace("[user]", Session("UserName").ToString())
