@@ -19,7 +19,7 @@ Public Class IP_PrintAdvance
 
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        Dim hcdto As New HospitalDto
+        Dim hcdto As HospitalDto
         Dim hcbll As New HospitalBLL
         Dim hccriteria As New Criteria
         hcdto = hcbll.Retrieve(hccriteria)(0)
@@ -38,16 +38,13 @@ Public Class IP_PrintAdvance
     End Sub
 
     Private Sub PrintDiscountVoucher(ByVal dmcslno As String, ByVal ircslno As String, ByVal RctNo As String)
-        Dim rsData As DataTable = New DataTable()
+        Dim rsData As DataTable
 
         Dim htmlString As String = ""
 
         Dim objData As New IPAdmissionBLL
 
-        Dim i As Integer = 0
         Dim strbld As New StringBuilder
-        Dim ItemPrice As Double = 0.0
-        strbld.Append("")
         Dim PanNo As String = ""
         Dim objBll As New RegistrationBLL
         Try
@@ -57,12 +54,12 @@ Public Class IP_PrintAdvance
             Dim st As StreamReader = objfile.OpenText
             htmlString = Server.HtmlDecode(st.ReadToEnd)
             st.Close()
-            Dim objlbl As New PrintTableList
-            Dim objPrintTable As New PrintTable
+            Dim objlbl As PrintTableList
+            Dim objPrintTable As PrintTable
             'Registration Information
 
 
-            Dim patientdt As New DataTable
+            Dim patientdt As DataTable
             Dim IPbll As New PatientBLL
             _genfun.HospitalInformation(htmlString)
             rsData = objData.getirno(Request("ircslno").ToString())
@@ -158,7 +155,7 @@ Public Class IP_PrintAdvance
 
                 '-------Mapping Consultants-----
 
-                Dim Cusersdt As New DataTable
+                Dim Cusersdt As DataTable
                 Dim CUsersCode As String = ""
                 Dim Cusersbll As New Cylaza.Sysatro.CAS.Domain.InPatientBLL
                 Cusersdt = Cusersbll.GetOutletIp(Session("HoCode"))
@@ -203,7 +200,7 @@ Public Class IP_PrintAdvance
 
 
     Public Function PrintIPAdvance(ByVal arslno As String) As Object
-        Dim objDt As DataTable = New DataTable()
+        Dim objDt As DataTable
         Dim rsData As Criteria
         Dim htmlString As String = ""
         Dim objBll As HospitalBLL
@@ -211,12 +208,7 @@ Public Class IP_PrintAdvance
         Dim i As Integer = 0
         Dim objData As New IPAdmissionBLL
         Dim strbld As New StringBuilder
-        Dim ItemPrice As Double = 0.0
 
-        strbld.Append("")
-
-
-        getHcDto = New HospitalDto()
         objBll = New HospitalBLL()
         rsData = New Criteria()
 
@@ -342,7 +334,7 @@ Public Class IP_PrintAdvance
                 htmlString = htmlString.Replace("[counter]", StrConv(Convert.ToString(Session("CounterName")), VbStrConv.ProperCase))
                 htmlString = htmlString.Replace("[user]", objDt.Rows(0)("USC_ALIAS").ToString)
                 Dim amt = NumberToWords(IIf(Convert.ToDouble(objDt.Rows(0)("ARN_AMOUNT").ToString) <> 0, objDt.Rows(0)("ARN_AMOUNT").ToString, 0))
-                htmlString = htmlString.Replace("[rupees]", amt.ToString)
+                htmlString = htmlString.Replace("[rupees]", amt)
                 PrintAreaDiv.InnerHtml = htmlString
             End If
         Catch ex As Exception
@@ -352,13 +344,11 @@ Public Class IP_PrintAdvance
 
     End Function
     Private Sub PrintPettyCash(ByVal pccslno As String)
-        Dim objDt As DataTable = New DataTable()
+        Dim objDt As DataTable
         Dim htmlString As String = ""
         Dim i As Integer = 0
         Dim objData As New IPPettyCashBLL
         Dim strbld As New StringBuilder
-        Dim ItemPrice As Double = 0.0
-        strbld.Append("")
 
         Try
             spTitle.InnerText = ""
@@ -410,7 +400,7 @@ Public Class IP_PrintAdvance
                 htmlString = htmlString.Replace("[counter]", Convert.ToString(Session("CounterName")))
                 Dim amt As String
                 amt = NumberToWords(IIf(Convert.ToDouble(totamt.ToString) <> 0, totamt.ToString, 0))
-                htmlString = htmlString.Replace("[rupees]", amt.ToString)
+                htmlString = htmlString.Replace("[rupees]", amt)
                 PrintAreaDiv.InnerHtml = htmlString
             End If
 
@@ -1265,15 +1255,14 @@ Public Class IP_PrintAdvance
     End Function
     Public Shared Function NumberToWords(ByVal Num As Decimal) As String
         Dim paisaswords As String
-        Dim dt As New DataTable
+        Dim dt As DataTable
         Dim returnword As String
         Dim paisastring As New System.Text.StringBuilder
 
         Num = FormatNumber(Num, 2, TriState.False, TriState.UseDefault, TriState.False)
-        Dim iBill As Integer = Math.Floor(CDec(Num))
+        Dim iBill As Integer = Math.Floor(Num)
         Dim p As Integer
         Dim iDfund As Decimal = (Num - iBill) * 100
-        Dim Rs As Integer = iBill
 
         Dim rgTens() As String = New String(9) {"", "One ", "Two ", "Three ", "Four ", "Five ", _
             "Six ", "Seven ", "Eight ", "Nine "}
@@ -1298,19 +1287,19 @@ Public Class IP_PrintAdvance
         End If
 
         'First will contain the last three digits
-        intTemp(0) = CInt(Math.Floor(CDec(Rs Mod 1000)))
+        intTemp(0) = iBill Mod 1000
 
         'Second will contain 3 digits to 5 digits
-        intTemp(1) = CInt(Math.Floor(Rs / 1000))
+        intTemp(1) = CInt(Math.Floor(iBill / 1000))
 
         'Third will contain 6 digits to 7 digits   
-        intTemp(2) = CInt(Math.Floor(Rs / 100000))
+        intTemp(2) = CInt(Math.Floor(iBill / 100000))
 
-        intTemp(1) = CInt(Math.Floor(intTemp(1) - 100 * intTemp(2)))
+        intTemp(1) = intTemp(1) - 100 * intTemp(2)
 
         'Fourth will contain rest of the digits
-        intTemp(3) = CInt(Math.Floor(Rs / 10000000))
-        intTemp(2) = CInt(Math.Floor(intTemp(2) - 100 * intTemp(3)))
+        intTemp(3) = CInt(Math.Floor(iBill / 10000000))
+        intTemp(2) = intTemp(2) - 100 * intTemp(3)
 
         'Making of array complete
 
@@ -1334,7 +1323,7 @@ Public Class IP_PrintAdvance
             If intTemp(j) Then
 
                 'Get the this number's last digit
-                iTemp = CInt(Math.Floor(intTemp(j) Mod 10))
+                iTemp = intTemp(j) Mod 10
 
                 'Get the this number's 10th digit
                 iTemp1 = CInt(Math.Floor(intTemp(j) / 10))
