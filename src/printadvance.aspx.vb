@@ -54,17 +54,17 @@ Public Class IP_PrintAdvance
             Dim st As StreamReader = objfile.OpenText
             htmlString = Server.HtmlDecode(st.ReadToEnd)
             st.Close()
-            Dim objlbl As PrintTableList
+            Dim objPrintTableList As PrintTableList
             Dim objPrintTable As PrintTable
             'Registration Information
 
 
             Dim patientdt As DataTable
-            Dim IPbll As New PatientBLL
+            Dim patientbll As New PatientBLL
             _genfun.HospitalInformation(htmlString)
             rsData = objData.getirno(Request("ircslno").ToString())
             If (Not rsData Is Nothing) Then
-                patientdt = IPbll.GetPatientById(rsData.Rows(0)("PT_NO").ToString, "IP", "", "", "")
+                patientdt = patientbll.GetPatientById(rsData.Rows(0)("PT_NO").ToString, "IP", "", "", "")
                 Dim ptpayabledt As DataTable
                 ptpayabledt = objData.getbillnumber(Request("dmcslno").ToString)
                 htmlString = htmlString.Replace("[Patient Id]", rsData.Rows(0)("PT_NO").ToString)
@@ -94,11 +94,11 @@ Public Class IP_PrintAdvance
                                        Convert.ToDateTime(rsData.Rows(0)("IRD_DATE").ToString).ToString(
                                            "dd/MM/yyyy hh:mm:ss tt", System.Globalization.CultureInfo.InvariantCulture))
                 'Table configuration
-                objlbl = _genfun.GetPrintTable(htmlString)
+                objPrintTableList = _genfun.GetPrintTable(htmlString)
 
                 htmlString = htmlString.Replace("[REMARKS]", Server.HtmlEncode(rsData.Rows(0)("IRC_DESC").ToString))
 
-                objPrintTable = objlbl.GetPrintTable("[item List]")
+                objPrintTable = objPrintTableList.GetPrintTable("[item List]")
                 strbld.AppendLine("<table id='tblproList'  cellspacing='0' cellpadding='2' style='" & objPrintTable.TableStyle & "'>")
 
                 strbld.AppendLine("<thead>")
@@ -153,17 +153,17 @@ Public Class IP_PrintAdvance
                 strbld.AppendLine("</table>")
                 htmlString = htmlString.Replace("[item List]", strbld.ToString())
 
-                '-------Mapping Consultants-----
+                '-------Outlet-----
 
-                Dim Cusersdt As DataTable
-                Dim CUsersCode As String = ""
-                Dim Cusersbll As New Cylaza.Sysatro.CAS.Domain.InPatientBLL
-                Cusersdt = Cusersbll.GetOutletIp(Session("HoCode"))
-                If (Cusersdt.Rows.Count > 0) Then
-                    CUsersCode = Cusersdt.Rows(0)("OU_CODE").ToString
+                Dim outletdt As DataTable
+                Dim OutletCode As String = ""
+                Dim outletbll As New InPatientBLL
+                outletdt = outletbll.GetOutletIp(Session("HoCode"))
+                If (outletdt.Rows.Count > 0) Then
+                    OutletCode = outletdt.Rows(0)("OU_CODE").ToString
                 End If
-                Dim CountersName As String = New Cylaza.Sysatro.CAS.Domain.BillingBLL().GetOutlet(CUsersCode)
-                htmlString = htmlString.Replace("[outlet]", CountersName)
+                Dim OutletName As String = New BillingBLL().GetOutlet(OutletCode)
+                htmlString = htmlString.Replace("[outlet]", OutletName)
                 htmlString = htmlString.Replace("[user]", rsData.Rows(0)("USC_ALIAS").ToString())
 
                 'Report generation
@@ -201,18 +201,18 @@ Public Class IP_PrintAdvance
 
     Public Function PrintIPAdvance(ByVal arslno As String) As Object
         Dim objDt As DataTable
-        Dim rsData As Criteria
+        Dim hccriteria As Criteria
         Dim htmlString As String = ""
-        Dim objBll As HospitalBLL
-        Dim getHcDto As HospitalDto
+        Dim hcbll As HospitalBLL
+        Dim hcdto As HospitalDto
         Dim i As Integer = 0
         Dim objData As New IPAdmissionBLL
         Dim strbld As New StringBuilder
 
-        objBll = New HospitalBLL()
-        rsData = New Criteria()
+        hcbll = New HospitalBLL()
+        hccriteria = New Criteria()
 
-        getHcDto = objBll.Retrieve(rsData)(0)
+        hcdto = hcbll.Retrieve(hccriteria)(0)
         Try
             spTitle.InnerText = ""
             Dim strpath As String = Server.MapPath("~") & "\Html\"
@@ -227,38 +227,38 @@ Public Class IP_PrintAdvance
 
             If (objDt.Rows.Count > 0) Then
 
-                htmlString = htmlString.Replace("[Hospital Name]", getHcDto.HospitalName.ToString())
+                htmlString = htmlString.Replace("[Hospital Name]", hcdto.HospitalName.ToString())
 
-                If (Not IsDBNull(getHcDto.HospitalAddress1) And getHcDto.HospitalAddress1 <> "") Then
-                    HosAddress = getHcDto.HospitalAddress1
+                If (Not IsDBNull(hcdto.HospitalAddress1) And hcdto.HospitalAddress1 <> "") Then
+                    HosAddress = hcdto.HospitalAddress1
 
                 End If
-                If (Not IsDBNull(getHcDto.HospitalAddress2) And getHcDto.HospitalAddress2 <> "") Then
+                If (Not IsDBNull(hcdto.HospitalAddress2) And hcdto.HospitalAddress2 <> "") Then
 
 
                     If (HosAddress.Trim.Length > 0) Then
-                        HosAddress = HosAddress + ", " + getHcDto.HospitalAddress2
+                        HosAddress = HosAddress + ", " + hcdto.HospitalAddress2
                     Else
-                        HosAddress = getHcDto.HospitalAddress2
+                        HosAddress = hcdto.HospitalAddress2
                     End If
                 End If
 
-                If (Not IsDBNull(getHcDto.HospitalAddress3) And getHcDto.HospitalAddress3 <> "") Then
+                If (Not IsDBNull(hcdto.HospitalAddress3) And hcdto.HospitalAddress3 <> "") Then
 
                     If (HosAddress.Trim.Length > 0) Then
-                        HosAddress = HosAddress + ", " + getHcDto.HospitalAddress3
+                        HosAddress = HosAddress + ", " + hcdto.HospitalAddress3
                     Else
-                        HosAddress = getHcDto.HospitalAddress3
+                        HosAddress = hcdto.HospitalAddress3
                     End If
 
                 End If
 
-                If (Not IsDBNull(getHcDto.HospitalAddress4) And getHcDto.HospitalAddress4 <> "") Then
+                If (Not IsDBNull(hcdto.HospitalAddress4) And hcdto.HospitalAddress4 <> "") Then
 
                     If (HosAddress.Trim.Length > 0) Then
-                        HosAddress = HosAddress + ", " + getHcDto.HospitalAddress4
+                        HosAddress = HosAddress + ", " + hcdto.HospitalAddress4
                     Else
-                        HosAddress = getHcDto.HospitalAddress4
+                        HosAddress = hcdto.HospitalAddress4
                     End If
 
                 End If
@@ -1257,14 +1257,14 @@ Public Class IP_PrintAdvance
         Dim paisaswords As String
         Dim dt As DataTable
         Dim returnword As String
-        Dim paisastring As New System.Text.StringBuilder
+        Dim rupeesstring As New System.Text.StringBuilder
 
         Num = FormatNumber(Num, 2, TriState.False, TriState.UseDefault, TriState.False)
-        Dim iBill As Integer = Math.Floor(Num)
-        Dim p As Integer
-        Dim iDfund As Decimal = (Num - iBill) * 100
+        Dim rupees As Integer = Math.Floor(Num)
+        Dim hundreds As Integer
+        Dim paise As Decimal = (Num - rupees) * 100
 
-        Dim rgTens() As String = New String(9) {"", "One ", "Two ", "Three ", "Four ", "Five ", _
+        Dim rgUnits() As String = New String(9) {"", "One ", "Two ", "Three ", "Four ", "Five ", _
             "Six ", "Seven ", "Eight ", "Nine "}
 
         Dim rgTeens() As String = New String(9) {"Ten ", "Eleven ", "Twelve ", "Thirteen ", _
@@ -1275,97 +1275,97 @@ Public Class IP_PrintAdvance
 
         Dim rgPlace() As String = New String(2) {"Thousand ", "Lakh ", "Crore "}
 
-        Dim GetFirst As Integer
+        Dim firstGroup As Integer
 
-        Dim intTemp() As Integer = New Integer(4) {}
+        Dim groups() As Integer = New Integer(4) {}
 
-        GetFirst = 0
+        firstGroup = 0
 
-        If iBill = 0 Then
+        If rupees = 0 Then
             NumberToWords = "Zero"
             Exit Function
         End If
 
         'First will contain the last three digits
-        intTemp(0) = iBill Mod 1000
+        groups(0) = rupees Mod 1000
 
         'Second will contain 3 digits to 5 digits
-        intTemp(1) = CInt(Math.Floor(iBill / 1000))
+        groups(1) = CInt(Math.Floor(rupees / 1000))
 
         'Third will contain 6 digits to 7 digits   
-        intTemp(2) = CInt(Math.Floor(iBill / 100000))
+        groups(2) = CInt(Math.Floor(rupees / 100000))
 
-        intTemp(1) = intTemp(1) - 100 * intTemp(2)
+        groups(1) = groups(1) - 100 * groups(2)
 
         'Fourth will contain rest of the digits
-        intTemp(3) = CInt(Math.Floor(iBill / 10000000))
-        intTemp(2) = intTemp(2) - 100 * intTemp(3)
+        groups(3) = CInt(Math.Floor(rupees / 10000000))
+        groups(2) = groups(2) - 100 * groups(3)
 
         'Making of array complete
 
         Dim i As Integer
-        For i = 3 To GetFirst Step -1
+        For i = 3 To firstGroup Step -1
 
-            If intTemp(i) <> 0 Then
+            If groups(i) <> 0 Then
                 'This is my first number in my given number
-                GetFirst = i
+                firstGroup = i
                 Exit For
 
             End If
         Next
 
         Dim j As Integer
-        Dim iTemp As Integer
-        Dim iTemp1 As Integer
+        Dim units As Integer
+        Dim tens As Integer
 
-        For j = GetFirst To 0 Step -1
+        For j = firstGroup To 0 Step -1
 
-            If intTemp(j) Then
+            If groups(j) Then
 
                 'Get the this number's last digit
-                iTemp = intTemp(j) Mod 10
+                units = groups(j) Mod 10
 
                 'Get the this number's 10th digit
-                iTemp1 = CInt(Math.Floor(intTemp(j) / 10))
+                tens = CInt(Math.Floor(groups(j) / 10))
 
                 'Get the this number's 100 digit
-                p = CInt(Math.Floor(intTemp(j) / 100))
+                hundreds = CInt(Math.Floor(groups(j) / 100))
 
                 'Get the this number's 10th digit
-                iTemp1 = iTemp1 - 10 * p
+                tens = tens - 10 * hundreds
 
 
-                If p > 0 Then
+                If hundreds > 0 Then
 
-                    paisastring.Append(rgTens(p) & "Hundred ")
+                    rupeesstring.Append(rgUnits(hundreds) & "Hundred ")
 
                 End If
 
-                If iTemp > 0 Or iTemp1 > 0 Then
+                If units > 0 Or tens > 0 Then
 
-                    If p > 0 Then
+                    If hundreds > 0 Then
 
-                        paisastring.Append(" and ")
+                        rupeesstring.Append(" and ")
 
                     End If
 
-                    If iTemp1 = 0 Then
+                    If tens = 0 Then
 
-                        paisastring.Append(rgTens(iTemp))
+                        rupeesstring.Append(rgUnits(units))
 
-                    ElseIf iTemp1 = 1 Then
+                    ElseIf tens = 1 Then
 
-                        paisastring.Append(rgTeens(iTemp))
+                        rupeesstring.Append(rgTeens(units))
 
                     Else
 
-                        paisastring.Append(rgTwenty(iTemp1 - 2) & rgTens(iTemp))
+                        rupeesstring.Append(rgTwenty(tens - 2) & rgUnits(units))
 
                     End If
 
                     If j Then
 
-                        paisastring.Append(rgPlace(j - 1))
+                        rupeesstring.Append(rgPlace(j - 1))
 
                     End If
 
@@ -1376,17 +1376,17 @@ Public Class IP_PrintAdvance
         Next
 
         paisaswords = ""
-        If iDfund > 0 Then
-            paisaswords = NumberToWords(iDfund)
+        If paise > 0 Then
+            paisaswords = NumberToWords(paise)
         End If
         returnword = ""
 
         Dim objbll As New Cylaza.Sysatro.CAS.Domain.PharmacyStoreBLL()
         dt = objbll.GetCurrency()
         If (paisaswords.Trim.Length > 0) Then
-            returnword = paisastring.ToString() & dt.Rows(0)("CURRANCY") & " and " & paisaswords & dt.Rows(0)("COINNOTATION") & " Only"
+            returnword = rupeesstring.ToString() & dt.Rows(0)("CURRANCY") & " and " & paisaswords & dt.Rows(0)("COINNOTATION") & " Only"
         Else
-            returnword = paisastring.ToString()
+            returnword = rupeesstring.ToString()
         End If
         NumberToWords = returnword
     End Function
