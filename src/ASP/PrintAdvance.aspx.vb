@@ -37,7 +37,7 @@ Public Class ip_printadvance_aspx
     End Property
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control3() As HtmlMeta
+    Private Function __BuildControlViewportMeta() As HtmlMeta
         Dim meta As New HtmlMeta()
         meta.Content = "width=device-width, initial-scale=1.0, maximum-scale=1.0, user-scalable=0"
         meta.Name = "viewport"
@@ -45,7 +45,7 @@ Public Class ip_printadvance_aspx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control4() As HtmlLink
+    Private Function __BuildControlSiteStyleLink() As HtmlLink
         Dim link As New HtmlLink()
         link.Href = "../CSS/bluestyle.css"
         DirectCast(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
@@ -54,7 +54,7 @@ Public Class ip_printadvance_aspx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control5() As HtmlLink
+    Private Function __BuildControlReportStyleLink() As HtmlLink
         Dim link As New HtmlLink()
         link.Href = "../CSS/StyleReport.css"
         DirectCast(link, IAttributeAccessor).SetAttribute("rel", "stylesheet")
@@ -63,7 +63,7 @@ Public Class ip_printadvance_aspx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control6() As HtmlLink
+    Private Function __BuildControlRecordStyleLink() As HtmlLink
         Dim link As New HtmlLink()
         link.Href = "../CSS/EMRPatientRecord.css"
         DirectCast(link, IAttributeAccessor).SetAttribute("rel", "Stylesheet")
@@ -72,7 +72,7 @@ Public Class ip_printadvance_aspx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control7() As HtmlLink
+    Private Function __BuildControlIconLink() As HtmlLink
         Dim link As New HtmlLink()
         DirectCast(link, IAttributeAccessor).SetAttribute("rel", "shortcut icon")
         link.Href = "../img/favicon.ico"
@@ -80,37 +80,37 @@ Public Class ip_printadvance_aspx
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control8() As HtmlTitle
+    Private Function __BuildControlPageTitle() As HtmlTitle
         Dim pageTitle As New HtmlTitle()
         Return pageTitle
     End Function
 
     <System.Diagnostics.DebuggerNonUserCode()>
-    Private Function __BuildControl__control2() As HtmlHead
+    Private Function __BuildControlHead() As HtmlHead
         Dim head As New HtmlHead("head")
-        Dim viewportMeta As HtmlMeta = __BuildControl__control3()
+        Dim viewportMeta As HtmlMeta = __BuildControlViewportMeta()
         Dim siteStyleLink, reportStyleLink, recordStyleLink, iconLink As HtmlLink
         Dim pageTitle As HtmlTitle
         Dim parser As IParserAccessor = head
         parser.AddParsedSubObject(viewportMeta)
-        siteStyleLink = __BuildControl__control4()
+        siteStyleLink = __BuildControlSiteStyleLink()
         parser.AddParsedSubObject(siteStyleLink)
-        reportStyleLink = __BuildControl__control5()
+        reportStyleLink = __BuildControlReportStyleLink()
         parser.AddParsedSubObject(reportStyleLink)
-        recordStyleLink = __BuildControl__control6()
+        recordStyleLink = __BuildControlRecordStyleLink()
         parser.AddParsedSubObject(recordStyleLink)
-        iconLink = __BuildControl__control7()
+        iconLink = __BuildControlIconLink()
         parser.AddParsedSubObject(iconLink)
-        pageTitle = __BuildControl__control8()
+        pageTitle = __BuildControlPageTitle()
         parser.AddParsedSubObject(pageTitle)
-        ' The head renders through __Render__control2, which mixes its child controls with raw
+        ' The head renders through __RenderHead, which mixes its child controls with raw
         ' script text.
-        head.SetRenderMethodDelegate(New RenderMethod(AddressOf __Render__control2))
+        head.SetRenderMethodDelegate(New RenderMethod(AddressOf __RenderHead))
         Return head
     End Function
 
-    Private Sub __Render__control2(ByVal __w As HtmlTextWriter, ByVal parameterContainer As Control)
-        ' These indices follow the add order in __BuildControl__control2: 0 viewport, 1 to 3
+    Private Sub __RenderHead(ByVal __w As HtmlTextWriter, ByVal parameterContainer As Control)
+        ' These indices follow the add order in __BuildControlHead: 0 viewport, 1 to 3
         ' stylesheets, 4 icon, 5 title. Reordering the adds changes what each index renders.
         parameterContainer.Controls(0).RenderControl(__w)
         parameterContainer.Controls(1).RenderControl(__w)
@@ -187,7 +187,7 @@ Public Class ip_printadvance_aspx
         Dim form As HtmlForm
         Dim parser As IParserAccessor = __ctrl
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & "<!DOCTYPE html PUBLIC ""-//W3C//DTD XHTML 1.0 Transitional//EN"" ""http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd"">" & vbCrLf & vbCrLf & "<html xmlns=""http://www.w3.org/1999/xhtml"">" & vbCrLf))
-        head = __BuildControl__control2()
+        head = __BuildControlHead()
         parser.AddParsedSubObject(head)
         parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<body>" & vbCrLf & "    "))
         form = __BuildControlform1()
